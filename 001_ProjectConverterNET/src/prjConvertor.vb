@@ -1290,16 +1290,17 @@ Private Shared iter As Integer
             Dim pitem As VCProjectItem
             pitem = Nothing
 
-            ' The first file with a matching extension decides the result for this folder.
-            ' Subfolders are searched recursively and their results ORed in.
+            ' The first file with a matching extension (with pretok, one of this pass's phase)
+            ' decides the result for this folder. Subfolders are searched recursively and their
+            ' results ORed in.
             For Each pitem In items
                 WriteLog("CheckFolderS: " + pitem.ItemName)
                 If pitem.Kind = "VCFile" Then
                     Dim vcFile As VCFile = CType(pitem, VCFile)
                     If Array.IndexOf(Split(srcFilter, ";"), vcFile.Extension) >= 0 Then
                         If pretok Then
-                            If isSamePrecompilationPhase(vcFile, create) Then
-                                Return areFiles
+                            If Not isSamePrecompilationPhase(vcFile, create) Then
+                                Continue For
                             End If
                         End If
                         areFiles = True

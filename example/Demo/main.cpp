@@ -1,0 +1,7 @@
+#include "stdafx.h"
+
+int main()
+{
+    printf("%d\n", demo_level());
+    return 0;
+}
