@@ -1,8 +1,11 @@
 ' Runs the integration's programs as their users do, and makes the folders and projects the tests need.
+' The add-in and the layout are one per machine, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Module Helpers
 
-    ' The checkout's root: the tests build into tests/bin/.
-    Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
+    ' The checkout's root: the tests build into bin/.
+    Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".."))
 
     Public ReadOnly Property Bin(ByVal name As String) As String
         Get

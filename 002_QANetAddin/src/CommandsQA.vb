@@ -265,7 +265,7 @@ Public Class CommandsQA
                 WriteLog("Set OBVITOR Environment")
                 ' If the environment cannot be set, the whole run ends and any later product
                 ' in the list is skipped.
-                If setObvitorEnv(runProcess, product) Then 'product
+                If setPrlEnv(runProcess, product) Then 'product
 
                     WriteLog("Environment set OK")
                     ' Only the first product that gets its environment set has its pane
@@ -461,14 +461,14 @@ Public Class CommandsQA
 #End Region
 #Region "TaskList events and methods"
     Public Shared Sub AddTLIcon(ByVal op As OutputWindowPane)
-        Dim TaskIcon As String = ObvitorEnv.QANetPath & "bin\qa.bmp"
+        Dim TaskIcon As String = PrlEnv.QANetPath & "bin\qa.bmp"
         Dim st As Object = Nothing
         Dim hr As Integer
         Dim subctg As String
 
         hr = OleLoadPictureFile(TaskIcon, st)
 
-        Dim product As String = ObvitorEnv.getProduct(Nothing, False)
+        Dim product As String = PrlEnv.getProduct(Nothing, False)
         subctg = product & " Analysis"
         Dim DstrWindow As Window
         Dim taskList As EnvDTE.TaskList
@@ -615,7 +615,7 @@ Public Class CommandsQA
         tsk.descrip = ""
         tsk.text = ""
     End Sub
-    Private Shared Sub TaskListEvents_TaskNavigated(ByVal TaskItem As EnvDTE.TaskItem, ByRef NavigateHandled As Boolean)
+    Private Shared Sub TaskListEvents_TaskNavigated(ByVal TaskItem As EnvDTE.TaskItem, ByRef NavigateHandled As Boolean) Handles taskListEvents.TaskNavigated
         Dim DstrItem As EnvDTE.TaskItem
         Dim filename As String
         Dim txtWin As EnvDTE.TextWindow
@@ -647,6 +647,9 @@ Public Class CommandsQA
             ' Setting this stops the IDE's own navigation for the item.
             NavigateHandled = True
         End If
+    End Sub
+    Private Shared Sub outWinEvents_PaneUpdated(ByVal op As OutputWindowPane) Handles outWinEvents.PaneUpdated
+        AddTLIcon(op)
     End Sub
     Public Shared Function LinePutTaskList(ByVal line As String) As Integer
         '  It is not necessary to test whether errors are in documents of type

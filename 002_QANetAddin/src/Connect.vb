@@ -418,7 +418,7 @@ Public Class Connect
             If Utills.CheckSolutionOpen(oVB, True) Then
                 CommandsQA.doAction = "GenerateProject"
                 WriteLog("Generate QA C/C++ Project...")
-                GenerateProject.a()
+                GenerateProject.GenerateQAProject()
             Else
                 WriteLog("A VC++ Project must be open to use QAC/QAC++ tool!")
                 MessageBox.Show("A VC++ Project must be open to use QAC/QAC++ tool!", "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Information)

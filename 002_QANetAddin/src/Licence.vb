@@ -132,7 +132,7 @@ Public Class Licence
             ' product must match a TProduct member name exactly; otherwise Enum.Parse throws and
             ' Lock returns False.
             Dim valueToParse As Integer = CInt([Enum].Parse(GetType(TProduct), product))
-            Dim productPath As String = ObvitorEnv.getProductPath(product) & "bin\"
+            Dim productPath As String = PrlEnv.getProductPath(product) & "bin\"
             Directory.SetCurrentDirectory(productPath)
 
             Connect.WriteLog("Lock license: " & productPath & " " & product & String.Format("{0:n1}", ver))
@@ -163,9 +163,9 @@ Public Class Licence
             Dim verStr As String = Nothing
             Dim consoleVer As String = Nothing
             If product = "QAC" Then
-                verStr = ObvitorEnv.QACVersion
+                verStr = PrlEnv.QACVersion
             Else
-                verStr = ObvitorEnv.QACPPVersion
+                verStr = PrlEnv.QACPPVersion
             End If
             ' Everything up to the first dot is kept, then digits until the first non-digit;
             ' "7.2.1" gives "7.2", and "2.10 build" gives "2.10", parsed as 2.1. With no dot,
@@ -200,7 +200,7 @@ Public Class Licence
     Public Shared Function Unlock(ByVal product As String, ByVal isAnalysing As Boolean) As Boolean
         ' This runs outside the Try, so an exception from the path lookup or directory change
         ' reaches the caller.
-        Dim productPath As String = ObvitorEnv.getProductPath(product) & "bin\"
+        Dim productPath As String = PrlEnv.getProductPath(product) & "bin\"
         Directory.SetCurrentDirectory(productPath)
         Try
 #If RELEASELIC Then
@@ -226,8 +226,8 @@ Public Class Licence
         Dim productName As String = Nothing
         Dim retVal As Boolean = False
         Dim releaseMsg As String
-        Dim qac As String = ObvitorEnv.QACVersion
-        Dim qacpp As String = ObvitorEnv.QACPPVersion
+        Dim qac As String = PrlEnv.QACVersion
+        Dim qacpp As String = PrlEnv.QACPPVersion
         releaseMsg = vbCrLf & "QA C/C++ VS .NET Integration" & vbCrLf & "Info: FlexLM license has been released"
         Try
             ' With both versions present, the working directory is left unchanged and both output
@@ -235,11 +235,11 @@ Public Class Licence
             If qac IsNot Nothing And qacpp IsNot Nothing Then
                 retVal = True
             ElseIf qac IsNot Nothing Then
-                Dim productPath As String = ObvitorEnv.getProductPath("QAC") & "bin\"
+                Dim productPath As String = PrlEnv.getProductPath("QAC") & "bin\"
                 Directory.SetCurrentDirectory(productPath)
                 productName = "QAC"
             Else
-                Dim productPath As String = ObvitorEnv.getProductPath("QACPP") & "bin\"
+                Dim productPath As String = PrlEnv.getProductPath("QACPP") & "bin\"
                 Directory.SetCurrentDirectory(productPath)
                 productName = "QACPP"
             End If

@@ -265,8 +265,8 @@ Public Class Utills
             Dim activeConfig As EnvDTE.Configuration
             Dim productQAC As String
             Dim productQACPP As String
-            productQAC = ObvitorEnv.QACVersion
-            productQACPP = ObvitorEnv.QACPPVersion
+            productQAC = PrlEnv.QACVersion
+            productQACPP = PrlEnv.QACPPVersion
             Dim vcproject As VCProject
             Dim testCompile As String
             Dim srcFilterQAC As String
@@ -296,6 +296,7 @@ Public Class Utills
                 compileAs = cl.CompileAs.ToString()
             End If
             If (SelItemObj.Project Is Nothing And SelItemObj.ProjectItem Is Nothing) Then
+                ShowHideToolbar(False)
                 Connect.mcbReleaseFlexlm.Enabled = True
                 Connect.WriteLog("Logic enable: case Solution is selected: " & compileAs & " qac=" & productQAC & " qacpp=" & productQACPP)
             ElseIf (SelItemObj.ProjectItem Is Nothing And Not SelItemObj.Project Is Nothing) AndAlso (Not SelItemObj.Project.ConfigurationManager Is Nothing) Then
@@ -351,8 +352,8 @@ Public Class Utills
                 End If
                 Connect.WriteLog("Logic enable: project folder is selected: " & compileAs & " qac=" & productQAC & " qacpp=" & productQACPP)
             ElseIf (SelItemObj.Project Is Nothing And Not SelItemObj.ProjectItem Is Nothing) AndAlso (Not SelItemObj.ProjectItem.ConfigurationManager Is Nothing) Then
-                srcFilterQAC = ObvitorEnv.getSrcFilter("QAC", False)
-                srcFilterQACPP = ObvitorEnv.getSrcFilter("QACPP", False)
+                srcFilterQAC = PrlEnv.getSrcFilter("QAC", False)
+                srcFilterQACPP = PrlEnv.getSrcFilter("QACPP", False)
                 srcFilters = srcFilterQAC & ";" & srcFilterQACPP
                 ' The file is looked up in the project that contains the selected item, by item
                 ' name, not in the active project.
@@ -391,7 +392,7 @@ Public Class Utills
                         ' Default language is enabled when either product is present and the
                         ' extension is in that product's filter. For example, ".c" in the QAC
                         ' filter with QAC present is enough.
-                        If (((Not productQAC Is Nothing) And ObvitorEnv.extInSrcFilter(extension, srcFilterQAC)) Or ((Not productQACPP Is Nothing) And ObvitorEnv.extInSrcFilter(extension, srcFilterQACPP))) Then
+                        If (((Not productQAC Is Nothing) And PrlEnv.extInSrcFilter(extension, srcFilterQAC)) Or ((Not productQACPP Is Nothing) And PrlEnv.extInSrcFilter(extension, srcFilterQACPP))) Then
                             Connect.mcbAnalyseFile.Enabled = True
                             Connect.mcbResultsFile.Enabled = True
                             Connect.mcbAnalyseBuild.Enabled = True
@@ -404,7 +405,7 @@ Public Class Utills
                             Connect.WriteLog("Logic enable: " & SelItemObj.Name & " " & compileAs & " qac = " & productQAC & " qacpp = " & productQACPP)
                         End If
                     Case "compileAsC"
-                        If (Not productQAC Is Nothing) And ObvitorEnv.extInSrcFilter(extension, srcFilterQAC) Then
+                        If (Not productQAC Is Nothing) And PrlEnv.extInSrcFilter(extension, srcFilterQAC) Then
                             Connect.mcbAnalyseBuild.Enabled = True
                             Connect.mcbConfigureQA.Enabled = True
                             Connect.mcbGenerateProject.Enabled = True
@@ -417,7 +418,7 @@ Public Class Utills
                             Connect.WriteLog("Logic enable: " & SelItemObj.Name & " " & compileAs & " qac = " & productQAC & " qacpp = " & productQACPP)
                         End If
                     Case "compileAsCPlusPlus"
-                        If (Not productQACPP Is Nothing) And ObvitorEnv.extInSrcFilter(extension, srcFilterQACPP) Then
+                        If (Not productQACPP Is Nothing) And PrlEnv.extInSrcFilter(extension, srcFilterQACPP) Then
                             Connect.mcbAnalyseBuild.Enabled = True
                             Connect.mcbConfigureQA.Enabled = True
                             Connect.mcbGenerateProject.Enabled = True
@@ -487,7 +488,7 @@ Public Class Utills
             If Not product Is Nothing Then
                 ' QANetPath must end with a separator. For example, QANetPath & "QAC" &
                 ' "\qanet.cfg" gives "...\QAC\qanet.cfg".
-                set1.DocumentName = ObvitorEnv.QANetPath & product & "\qanet.cfg"
+                set1.DocumentName = PrlEnv.QANetPath & product & "\qanet.cfg"
                 If CBool(set1.MyGet("RBMsgBrw.Checked")) Then
                     view = " -view "
                 ElseIf CBool(set1.MyGet("RBMsgVS.Checked")) Then
@@ -528,7 +529,7 @@ Public Class Utills
                 Dim diag As String = ""
                 Dim FileW As System.IO.StreamWriter
                 Dim addOpt As String
-                set1.DocumentName = ObvitorEnv.QANetPath & product & "\qanet.cfg"
+                set1.DocumentName = PrlEnv.QANetPath & product & "\qanet.cfg"
                 If CBool(set1.MyGet("CBHdrWarning.Checked")) Then pathOpt = " -hdr- " Else pathOpt = " -hdr+ "
                 If CBool(set1.MyGet("CBDiagMode.Checked")) Then diag = "-su 0-7"
                 If prjOptions Then
@@ -561,7 +562,7 @@ Public Class Utills
                     FileW.WriteLine(diag.Trim())
                     If isHMWarnings(product) Then FileW.WriteLine("-hmw+")
                     FileW.WriteLine(getInclHstOption(product).TrimStart)
-                    addOpt = ObvitorEnv.QANetPath & product & "\additionalOptions.via"
+                    addOpt = PrlEnv.QANetPath & product & "\additionalOptions.via"
                     FileW.WriteLine("-via " & Chr(34) & addOpt & Chr(34))
                     FileW.Close()
                     Connect.WriteLog("Created via file: " & pa)
@@ -593,7 +594,7 @@ Public Class Utills
         Try
             Connect.WriteLog("CmaOption: " & product)
             If Not product Is Nothing Then
-                set1.DocumentName = ObvitorEnv.QANetPath & product & "\qanet.cfg"
+                set1.DocumentName = PrlEnv.QANetPath & product & "\qanet.cfg"
                 If CBool(set1.MyGet("CBCMA.Checked")) Then
                     al = getProjectAnalysis(product)
                     If Not al Is Nothing Then
@@ -624,9 +625,9 @@ Public Class Utills
         Connect.WriteLog("ProjectAnalysis: " & product)
         If Not product Is Nothing Then
             If product.ToUpper = "QAC" Then
-                iniFile = ObvitorEnv.QACVar("QACBIN") & "qac.ini"
+                iniFile = PrlEnv.QACVar("QACBIN") & "qac.ini"
             Else
-                iniFile = ObvitorEnv.QACPPVar("QACPPBIN") & "qacpp.ini"
+                iniFile = PrlEnv.QACPPVar("QACPPBIN") & "qacpp.ini"
             End If
 
             Try
@@ -659,7 +660,7 @@ Public Class Utills
         includeHierarchicString = ""
         Try
             If Not product Is Nothing Then
-                set1.DocumentName = ObvitorEnv.QANetPath & product & "\qanet.cfg"
+                set1.DocumentName = PrlEnv.QANetPath & product & "\qanet.cfg"
                 ' When the include-hierarchy box is unchecked, " -n 1599 " is returned with
                 ' surrounding spaces so it can be concatenated directly. When checked, the result
                 ' is "".
@@ -716,7 +717,7 @@ Public Class Utills
     Public Shared Sub saveProductHeaders(ByVal product As String)
         Try
             Dim set1 As MySettings
-            Dim path As String = ObvitorEnv.QANetPath()
+            Dim path As String = PrlEnv.QANetPath()
             set1 = New MySettings
             set1.DocumentName = path & "bin\QANetConfig.exe.config"
             Dim s As String = set1.Save_Config_Parameter("ProductForHeaders.Text", product, set1.DocumentName)
@@ -730,7 +731,7 @@ Public Class Utills
         Dim result As String = Nothing
         Try
             Dim set1 As MySettings
-            Dim path As String = ObvitorEnv.QANetPath()
+            Dim path As String = PrlEnv.QANetPath()
             set1 = New MySettings
             ' Differs from the name in saveProductHeaders only by case, which names the same file
             ' on a case-insensitive Windows file system.
@@ -748,7 +749,7 @@ Public Class Utills
         Try
             If Not product Is Nothing Then
                 Dim set1 As New MySettings
-                Dim path As String = ObvitorEnv.QANetPath()
+                Dim path As String = PrlEnv.QANetPath()
                 ' Only exact "QAC" selects the qac folder, and any other non-null value uses
                 ' qacpp.
                 If product.Equals("QAC") Then
@@ -769,7 +770,7 @@ Public Class Utills
         Dim result As Boolean = False
         Try
             Dim set1 As New MySettings
-            Dim path As String = ObvitorEnv.QANetPath()
+            Dim path As String = PrlEnv.QANetPath()
             ' Only "QACPP" reads a setting. A Nothing product throws, the Catch turns that into
             ' False.
             If product.Equals("QACPP") Then
@@ -787,7 +788,7 @@ Public Class Utills
         Dim result As Boolean = False
         Try
             Dim set1 As New MySettings
-            Dim path As String = ObvitorEnv.QANetPath()
+            Dim path As String = PrlEnv.QANetPath()
             If product.Equals("QACPP") Then
                 set1.DocumentName = path + "qacpp\qanet.cfg"
                 ' The key has no ".Checked" suffix, unlike the other flags. Errors return False
