@@ -34,7 +34,9 @@ Public Class Host
         addIn.OnConnection(Dte, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
     End Sub
 
+    ' Lets the work still going end, then disconnects the add-in.
     Public Sub Unload()
+        WaitIdle()
         Dim custom As Array = New Object() {}
         addIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, custom)
         answering = False
@@ -62,8 +64,8 @@ Public Class Host
         Return output.OutputWindowPanes.Cast(Of OutputWindowPane)().Where(Function(p) p.Name = name).Select(Function(p) p.Text).FirstOrDefault()
     End Function
 
-    ' Waits until no process the add-in started runs, no dialog is open and the add-in's log
-    ' stands still, for a second on end.
+    ' Waits until no process the add-in started runs (but the settings dialog, which is the user's
+    ' to close), no message box is open and the add-in's log stands still, for a second on end.
     Public Sub WaitIdle()
         Dim log As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AddInn.log")
         Dim quiet As Integer = 0
@@ -82,7 +84,7 @@ Public Class Host
         For Each proc As String In Directory.GetDirectories("/proc")
             ' The fields after the name: state, parent.
             Dim stat As String() = ReadProc(proc & "/stat").Split(")"c).Last().Trim().Split(" "c)
-            If stat.Length > 1 AndAlso stat(1) = self AndAlso stat(0) <> "Z" Then Return True
+            If stat.Length > 1 AndAlso stat(1) = self AndAlso stat(0) <> "Z" AndAlso Not ReadProc(proc & "/cmdline").Contains("QANetConfig.exe") Then Return True
         Next
         Return OpenDialogs().Any()
     End Function
