@@ -152,8 +152,17 @@ Public Class AddinTests
     <Fact>
     Public Sub ConfigureStartsTheSettingsDialogForTheProduct()
         Start("crc.c")
+        Dim before As String() = Windows("QA C\+\+ Configuration")
         host.Click("Configure QA C/C++")
         Assert.Contains("Configuration: " & Root & "/bin\QANetConfig.exe QACPP", Log())
+        ' The dialog shows with the title from QACPP's settings; then it is ended, as closing the
+        ' solution would end it.
+        Assert.NotNull(Shown("QA C\+\+ Configuration", before))
+        For Each proc As String In Directory.GetDirectories("/proc")
+            If File.Exists(proc & "/cmdline") AndAlso File.ReadAllText(proc & "/cmdline").Contains("QANetConfig.exe") Then
+                Diagnostics.Process.GetProcessById(CInt(Path.GetFileName(proc))).Kill()
+            End If
+        Next
     End Sub
 
     <Fact>

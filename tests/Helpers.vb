@@ -26,6 +26,43 @@ Public Module Helpers
         End Using
     End Function
 
+    Public Function Xdo(ByVal arguments As String) As String
+        Dim info As New Diagnostics.ProcessStartInfo("xdotool", arguments)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(info)
+            Dim read As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
+            If Not p.WaitForExit(20000) Then p.Kill()
+            Return read.Result
+        End Using
+    End Function
+
+    ' The windows on the screen whose title matches (a regular expression, whole).
+    Public Function Windows(ByVal title As String) As String()
+        Return Xdo("search --onlyvisible --name ""^" & title & "$""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ' A window of that title that was not on the screen before, once it shows and has drawn itself;
+    ' Nothing after 20 seconds. (On Mono a message box answered on a thread that has ended can stay
+    ' mapped, so a title alone may name an old window.)
+    Public Function Shown(ByVal title As String, ByVal before As String()) As String
+        For i As Integer = 1 To 100
+            Dim fresh As String = Windows(title).Except(before).FirstOrDefault()
+            If fresh IsNot Nothing Then
+                Threading.Thread.Sleep(1000)
+                Return fresh
+            End If
+            Threading.Thread.Sleep(200)
+        Next
+        Return Nothing
+    End Function
+
+    ' Gives the window the keyboard and sends it the keys (xdotool's words).
+    Public Sub TypeInto(ByVal window As String, ByVal keys As String)
+        Assert.NotNull(window)
+        Xdo("windowfocus --sync " & window & " " & keys)
+    End Sub
+
     Public Function NewFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "qanet-tests", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)

@@ -142,9 +142,9 @@ Partial Public Class ConfigurationQA
                 'reset other product's CBAnalyseHdr:
                 Dim otherProductConfig As String
                 If (product.ToUpper.Equals("QAC")) Then
-                    otherProductConfig = ObvitorEnv.QANetPath + "QACPP\qanet.cfg"
+                    otherProductConfig = PrlEnv.QANetPath + "QACPP\qanet.cfg"
                 Else
-                    otherProductConfig = ObvitorEnv.QANetPath + "QAC\qanet.cfg"
+                    otherProductConfig = PrlEnv.QANetPath + "QAC\qanet.cfg"
                 End If
                 Dim otherCfgSettings As MySettings = New MySettings()
                 otherCfgSettings.DocumentName = otherProductConfig
@@ -166,7 +166,7 @@ Partial Public Class ConfigurationQA
     Private Sub Button_Help_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Help.Click
         Dim myProcess As New System.Diagnostics.Process()
         ' The path is quoted so a name with spaces reaches write as one argument.
-        Dim helpFileLoc As String = """" & ObvitorEnv.QANetPath & "NET 2003 Integration Readme.txt" & """"
+        Dim helpFileLoc As String = """" & PrlEnv.QANetPath & "NET 2003 Integration Readme.txt" & """"
 
         Try
             System.Diagnostics.Process.Start("write", helpFileLoc)
