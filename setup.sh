@@ -18,4 +18,6 @@ key "$integration" FirstTime int 1 QANetPath string "$root"
 key "$integration/qac" VERSION string 7.2 QACPATH string "$product" QACBIN string "${product}bin/" QACOUTPATH string "${root}qaout/"
 key "$integration/qacpp" VERSION string 2.2 QACPPPATH string "$product" QACPPBIN string "${product}bin/" QACPPOUTPATH string "${root}qaout/"
 key "microsoft/visualstudio/7.1/addins/qanetaddin.connect"
-mkdir -p "${root}qaout"
+mkdir -p "${root}qaout" "${root}bin"
+# Utills reads the dialog's settings as bin\QANETConfig.exe.config: the same file on Windows.
+ln -sfn QANetConfig.exe.config "${root}bin/QANETConfig.exe.config"

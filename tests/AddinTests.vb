@@ -15,7 +15,7 @@ Public Class AddinTests
     Private ReadOnly logStart As Long
 
     Public Sub New()
-        For Each f As String In {Path.Combine(Root, "QAC", "qanet.cfg"), Path.Combine(Root, "QACPP", "qanet.cfg")}
+        For Each f As String In {Path.Combine(Root, "QAC", "qanet.cfg"), Path.Combine(Root, "QACPP", "qanet.cfg"), Bin("QANetConfig.exe.config")}
             saved(f) = File.ReadAllBytes(f)
         Next
         Dim output As String = Path.Combine(Root, "qaout")
@@ -198,6 +198,12 @@ Public Class AddinTests
                             Return PrlEnv.getProduct(If(item = "App", Nothing, host.Dte.SelectedItems.Item(1)), False)
                         End Function
         Assert.Equal({Nothing, "QAC", "QACPP", Nothing, "QAC"}, {"App", "a.c", "b.cpp", "c.h", "d.C"}.Select(productOf).ToArray())
+        ' For headers: the product named in the dialog's settings.
+        Assert.Null(PrlEnv.getProduct(Nothing, True))
+        Dim dialogSettings As New MySettings()
+        dialogSettings.DocumentName = Bin("QANetConfig.exe.config")
+        dialogSettings.MyPut("ProductForHeaders.Text", "QACPP")
+        Assert.Equal("QACPP", PrlEnv.getProduct(Nothing, True))
         Dim qacpp As RegistryKey = Registry.LocalMachine.OpenSubKey(IntegrationKey & "\QACPP")
         Dim values As String() = qacpp.GetValueNames()
         Dim data As Object() = values.Select(Function(v) qacpp.GetValue(v)).ToArray()
