@@ -343,14 +343,12 @@ Namespace EnvDTE
         End Sub
 
         Public ReadOnly Property [Object] As Object
-        Public Property Visible As Boolean
 
+        ' The stand-in's tool windows are always there: showing and closing them change nothing.
         Public Sub Activate()
-            Visible = True
         End Sub
 
         Public Sub Close(Optional ByVal saveChanges As vsSaveChanges = vsSaveChanges.vsSaveChangesPrompt)
-            Visible = False
         End Sub
     End Class
 
