@@ -102,9 +102,10 @@ Public Class ConverterTests
         Dim pa As String() = Lines(folder, "only.p_a")
         Assert.Contains("-d ""NDEBUG""", pa)
         Assert.DoesNotContain("-d ""_DEBUG""", pa)
-        ' An unknown configuration writes nothing.
-        Assert.Equal(0, Run("ProjectConverterNET.exe", "QAC --vc """ & Sample & """ --file other.p_a --cfg Nope", folder).Item1)
+        ' An unknown configuration writes nothing, and a personality that cannot be written fails too.
+        Assert.Equal(1, Run("ProjectConverterNET.exe", "QAC --vc """ & Sample & """ --file other.p_a --cfg Nope", folder).Item1)
         Assert.False(File.Exists(Path.Combine(folder, "other.p_a")))
+        Assert.Equal(1, Run("ProjectConverterNET.exe", "QAC --vc """ & Sample & """ --file nowhere/other.p_a --cfg Release|Win32", folder).Item1)
     End Sub
 
     <Theory>

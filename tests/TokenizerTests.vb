@@ -20,6 +20,10 @@ Public Class TokenizerTests
         Assert.Equal({"A", "B"}, t.Values("-d"))
         Assert.Equal({"one.rsp", "two.rsp"}, t.Values("-@"))
         Assert.Empty(t.Values("-i"))
+        ' An @ glued to the text before it still starts a switch of its own.
+        Dim glued As New ProjectConverterNET.Tokenizer("-d B@one.rsp")
+        Assert.Equal({"B"}, glued.Values("-d"))
+        Assert.Equal({"one.rsp"}, glued.Values("-@"))
     End Sub
 
 End Class

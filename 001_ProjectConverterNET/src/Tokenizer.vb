@@ -16,7 +16,7 @@ Public Class Tokenizer
 
         sTemp = sCommandLine.Replace(Chr(9), " ")
         ' Each "@" starts its own switch, so "x@list" yields the tokens "-x" and "-@list".
-        sTemp = sTemp.Replace("@", "-@")
+        sTemp = sTemp.Replace("@", " -@")
         sTemp = sTemp.Trim(TokenSeparator.ToCharArray)
 
         'ensure all parameters are started with / or -

@@ -64,8 +64,8 @@ Private Shared iter As Integer
             Dim args As String() = Environment.GetCommandLineArgs()
 
             ' Index 0 of GetCommandLineArgs is the executable path, so fewer than two entries
-            ' means no arguments. Exit codes: 1 usage, 2 missing product or --vc, 3 project not
-            ' loaded or load failure.
+            ' means no arguments. Exit codes: 1 usage, a failed conversion or an option without its
+            ' value, 2 missing product or --vc, 3 project not loaded or load failure.
             If (args.Length < 2) Then
                 System.Console.WriteLine(usage)
                 Return 1
@@ -105,7 +105,8 @@ Private Shared iter As Integer
                         End Try
                         '
                         iter = 0
-                        If GenerateProject() = 0 Then
+                        Dim rez As Integer = GenerateProject()
+                        If rez = 0 Then
                             System.Console.WriteLine("Project file: " & getQAPrj() & " was created.")
                             WriteLog("Project file: " & getQAPrj() & " was created.")
                         Else
@@ -115,6 +116,7 @@ Private Shared iter As Integer
                         WriteLog("Iter = " & iter)
                         ' Close log file
                         If logFile IsNot Nothing Then logFile.Close()
+                        If rez <> 0 Then Return rez
                     Else
                         System.Console.WriteLine("Cannot find the project specified!")
                         If logFile IsNot Nothing Then logFile.Close()
@@ -138,6 +140,7 @@ Private Shared iter As Integer
             System.Console.WriteLine(ex.ToString)
             WriteLog(ex.ToString)
             If logFile IsNot Nothing Then logFile.Close()
+            Return 1
         End Try
         If logFile IsNot Nothing Then logFile.Close()
         'Return the code of the success
@@ -168,7 +171,7 @@ Private Shared iter As Integer
             Else
                 ' Options are matched case-sensitively. Each option that takes a value consumes
                 ' the next argument, and if it is last, args(i + 1) throws and Main's outer
-                ' handler reports it.
+                ' handler reports it and ends with 1.
                 Select Case args(i)
                     Case "--mp"
                         MsgPers = args(i + 1)
@@ -297,9 +300,10 @@ Private Shared iter As Integer
             If onlyNetPers Then
 
                 'Only the .net personality file is asked to be created
-                'If vccfgName is populated, the personality will be for this configuration
+                'If vccfgName is populated, the personality will be for this configuration,
+                'else for the project's first one
                 Dim cfgs As IVCCollection = CType(projNET.Configurations, IVCCollection)
-                cfg = CType(cfgs.Item(vccfgName), VCConfiguration)
+                cfg = CType(cfgs.Item(If(vccfgName Is Nothing, CObj(1), vccfgName)), VCConfiguration)
                 ' In --file mode an unknown configuration name ends with 1 before any file is
                 ' written.
                 If cfg Is Nothing Then
@@ -311,6 +315,7 @@ Private Shared iter As Integer
                     WriteLog("Analyser Personality OK: " & NETPers)
                     Return 0
                 End If
+                Return 1
             Else
 
                 WriteLog("Args: " & Environment.CommandLine)
@@ -538,8 +543,9 @@ Private Shared iter As Integer
         End If
         WriteLog("Start creating NET analyser personality " & filename)
         'Write to file all options for the analyser personality
+        Dim writer As System.IO.StreamWriter = Nothing
         Try
-            Dim writer As System.IO.StreamWriter = New System.IO.StreamWriter(perspath + filename, False, System.Text.Encoding.Default)
+            writer = New System.IO.StreamWriter(perspath + filename, False, System.Text.Encoding.Default)
 
             Dim includeDir As ArrayList = Nothing
             Dim defineVals As String() = Nothing
@@ -628,6 +634,7 @@ Private Shared iter As Integer
             Return perspath + filename
 
         Catch ex As Exception
+            If writer IsNot Nothing Then writer.Close()
             CreateNETAnalyserPers = Nothing
             WriteLog(ex.ToString)
             System.Console.WriteLine(ex.ToString)
@@ -997,9 +1004,9 @@ Private Shared iter As Integer
                 End If
 
         End Select
-        ' The /GX and /GZ tests look at the MIDL tool's AdditionalOptions, not the compiler's.
-        ' InStr returns 0 when the text is absent.
-        If InStr(midlOptions, "/GX") > 0 Then
+        ' The /GX and /GZ tests look at the compiler's AdditionalOptions. InStr returns 0 when the
+        ' text is absent.
+        If InStr(compilerTool.AdditionalOptions, "/GX") > 0 Then
             colMarco.Add("_CPPUNWIND")
         End If
 
@@ -1007,7 +1014,7 @@ Private Shared iter As Integer
             colMarco.Add("_MANAGED=1")
         End If
         Dim dlbuffer As Boolean = False
-        If InStr(midlOptions, "/GZ") > 0 Then
+        If InStr(compilerTool.AdditionalOptions, "/GZ") > 0 Then
             dlbuffer = True
         End If
 
@@ -1422,7 +1429,6 @@ Private Shared iter As Integer
                     If (pretok) Then
                         listItems(projNET, pchOption.pchCreateUsingSpecific)
                         defAnlPers = CreateNETAnalyserPers(Nothing, pchOption.pchUseUsingSpecific)
-                        defAnlPers = CreateNETAnalyserPers(Nothing, pchOption.pchNone)
                         If Not usrAnlPers Then
                             AnlPers = defAnlPers
                         End If
