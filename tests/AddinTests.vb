@@ -107,6 +107,16 @@ Public Class AddinTests
         Assert.Contains("-n 1599", via)
         Assert.True(File.Exists(Path.Combine(Path.GetTempPath(), "_qanet.temp.p_a")))
         Assert.Equal({"QA C/C++ VS .NET Integration: Unable to obtain the license for: QAC 7.2!"}, host.Dialogs)
+        ' A list that cannot be written leaves its product without files.
+        Dim lst As String = Path.Combine(Path.GetTempPath(), "_QACnet.lst")
+        File.Delete(lst)
+        Directory.CreateDirectory(lst)
+        Try
+            host.Click("Analyse File(s)")
+        Finally
+            Directory.Delete(lst)
+        End Try
+        Assert.Equal("QA C/C++ VS .NET Integration: Select a file to analyse!", host.Dialogs.Last())
     End Sub
 
     <Fact>
@@ -165,11 +175,14 @@ Public Class AddinTests
         Next
     End Sub
 
+    ' Run as a user runs the example host, which shows what the checker's GUI says: the project
+    ' it is given is generated first.
     <Fact>
     Public Sub StartGuiStartsTheCheckerWithTheProject()
-        Start("Demo")
-        host.Click("Start QAC/ QAC++ GUI")
+        Dim output As String = Run("ExampleHost.exe", "Demo ""Start QAC/ QAC++ GUI""").Item2
         Assert.Contains("QA GUI started for: QACPP" & vbCrLf & """" & Root & "/qaout/DemoQACPP\DemoQACPP.prj""", Log())
+        Assert.Contains("qacppanl.exe (stand-in): project " & Root & "/qaout/DemoQACPP\DemoQACPP.prj", output)
+        Assert.DoesNotContain("(not there)", output)
     End Sub
 
     <Fact>
@@ -239,6 +252,10 @@ Public Class AddinTests
         items.Add("QAC Analysis", " ", "error Q0017: First parameter", vsTaskPriority.vsTaskPriorityHigh, Nothing, True, "a.c(12,5)", 12).Navigate()
         Dim opened As Document = host.Dte.Documents.Item(1)
         Assert.Equal({"a.c", "12", "5"}, {opened.Selection.FileName, CStr(opened.Selection.Line), CStr(opened.Selection.Column)})
+        ' A folder's name may hold parentheses too.
+        items.Add("QAC Analysis", " ", "error Q0017: First parameter", vsTaskPriority.vsTaskPriorityHigh, Nothing, True, "old (2003)\a.c(12,5)", 12).Navigate()
+        opened = host.Dte.Documents.Item(2)
+        Assert.Equal({"old (2003)\a.c", "12", "5"}, {opened.Selection.FileName, CStr(opened.Selection.Line), CStr(opened.Selection.Column)})
     End Sub
 
 End Class

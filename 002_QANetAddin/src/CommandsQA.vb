@@ -124,12 +124,12 @@ Public Class CommandsQA
                 If Not (selItem.ProjectItem.ConfigurationManager Is Nothing) And product <> Nothing And selItem.ProjectItem.ContainingProject.Name = proj.Name Then
                     source_file = selItem.ProjectItem.FileNames(1)
                     dim_op = CreateOutputDirectory(product, selItem, source_file)
-                    If product = "QAC" And qac_version <> Nothing Then
+                    If product = "QAC" And op_list IsNot Nothing Then
                         op_list.WriteLine("-op " & ChrW(34) & dim_op & ChrW(34))
                         op_list.WriteLine(ChrW(34) & source_file & ChrW(34))
                         cnt = cnt + 1
                     End If
-                    If product = "QACPP" And qacpp_version <> Nothing Then
+                    If product = "QACPP" And op1_list IsNot Nothing Then
                         op1_list.WriteLine("-op " & ChrW(34) & dim_op & ChrW(34))
                         op1_list.WriteLine(ChrW(34) & source_file & ChrW(34))
                         cnt1 = cnt1 + 1
@@ -140,12 +140,12 @@ Public Class CommandsQA
                 End If
             End If
         Next
-        ' Only the lists opened above, under the same version test, are closed.
-        If qac_version <> Nothing Then
+        ' Only the lists opened above are closed.
+        If op_list IsNot Nothing Then
             op_list.Flush()
             op_list.Close()
         End If
-        If qacpp_version <> Nothing Then
+        If op1_list IsNot Nothing Then
             op1_list.Flush()
             op1_list.Close()
 
@@ -298,6 +298,8 @@ Public Class CommandsQA
                         If view = " -disp " Then
                             qaw_proj = qaw_proj & " -m+ "
                             dispMode = True
+                        Else
+                            dispMode = False
                         End If
 
                         WriteLog("Argument analysis: " & qaw_proj)
@@ -317,7 +319,9 @@ Public Class CommandsQA
                         WriteLog("Analysing file process: " & runProcess.StartInfo.FileName & " " & runProcess.StartInfo.Arguments)
 
                         ' The licence is taken before the process starts and released only
-                        ' after its output has been read to the end.
+                        ' after its output has been read to the end, with the isAnalysing that
+                        ' Lock got: OnProcessExit may clear the shared flag before that.
+                        Dim lockedAnalysing As Boolean = isAnalysing
                         If Licence.Lock(product, isAnalysing) Then 'verific doar daca se poate obtine licenta sau nu
                             WriteLog("Licence is locked, start analysing")
 
@@ -337,6 +341,7 @@ Public Class CommandsQA
                             WriteLog("Delete task List Items")
                             stdoutput = runProcess.StandardOutput
                             errOutput = runProcess.StandardError
+                            Dim errRead As Tasks.Task(Of String) = errOutput.ReadToEndAsync()
 
                             lcnt = 0
                             tskNo = 0
@@ -344,7 +349,8 @@ Public Class CommandsQA
 
                             output = stdoutput.ReadLine()
                             ' Reading stops at end of output or when Connect.thrRunning turns
-                            ' false. Standard error is read only after this loop ends.
+                            ' false. Standard error is read meanwhile, so that neither pipe
+                            ' fills and stalls the analyser.
                             Do While Not output Is Nothing And Connect.thrRunning
                                 output = LTrim(output)
                                 ' A nonzero result marks a warning, error or context line.
@@ -365,7 +371,7 @@ Public Class CommandsQA
                                 output = stdoutput.ReadLine()
                             Loop
 
-                            errored = errOutput.ReadToEnd()
+                            errored = errRead.Result
                             If errored <> Nothing Then
                                 WriteToQAPane(product & " Output", vbCrLf & errored)
                             End If
@@ -378,16 +384,18 @@ Public Class CommandsQA
                                 Call FlushTaskListItems()
                                 WriteLog("FlushTaskListItems")
                             End If
-                            Licence.Unlock(product, isAnalysing)
+                            Licence.Unlock(product, lockedAnalysing)
                             WriteLog("Licence unlocked")
                             ThreadPool.QueueUserWorkItem(AddressOf RunTimer, product)
                             WriteLog("Restart Timer")
+                            runProcess.WaitForExit()
                             WriteLog("Analyse File exit code: " & runProcess.ExitCode)
 
                         Else
                             MessageBox.Show("Unable to obtain the license for: " & product & " " & String.Format("{0:n1}", Licence.verSng) & "!", "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             mcbAnalyseFile.Enabled = True
                             Call DeleteTaskListItems(product)
+                            ThreadPool.QueueUserWorkItem(AddressOf RunTimer, product)
                         End If
                     Catch excep As InvalidOperationException
                         WriteLog(excep.ToString)
@@ -627,11 +635,11 @@ Public Class CommandsQA
         If TaskItem.FileName <> "" Then
             DstrItem = TaskItem
             filename = TaskItem.FileName
-            ' FileName holds "path(line,col)" as set by SetTaskMessage. Cutting at the first
-            ' "(" gives the path, and the text between "," and ")" gives the column.
-            filename = Left(DstrItem.FileName, InStr(filename, "(") - 1)
+            ' FileName holds "path(line,col)" as set by SetTaskMessage. Cutting at the last
+            ' "(" gives the path, and the text between the last "," and ")" gives the column.
+            filename = Left(DstrItem.FileName, InStrRev(filename, "(") - 1)
             Try
-                col = Convert.ToInt16(Mid(DstrItem.FileName, InStr(DstrItem.FileName, ",") + 1, InStr(DstrItem.FileName, ")") - InStr(DstrItem.FileName, ",") - 1))
+                col = Convert.ToInt16(Mid(DstrItem.FileName, InStrRev(DstrItem.FileName, ",") + 1, InStrRev(DstrItem.FileName, ")") - InStrRev(DstrItem.FileName, ",") - 1))
             Catch ex As ArgumentException
                 col = 1
 

@@ -599,7 +599,7 @@ Public Class Connect
 
         Dim QACPersFile As New MySettings
         Dim CPPPersFile As New MySettings
-        Dim myRegKey As Microsoft.Win32.RegistryKey
+        Dim myRegKey As Microsoft.Win32.RegistryKey = Nothing
         Try
             ' The key is opened for writing under LocalMachine. If it is absent, OpenSubKey
             ' returns Nothing and GetValue throws. The Catch below then reports the missing
@@ -668,6 +668,8 @@ Public Class Connect
         Catch ex As Exception
             WriteLog(ex.ToString)
             MessageBox.Show("Cannot find QA C/C++ Integration registry key!", "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If myRegKey IsNot Nothing Then myRegKey.Close()
         End Try
     End Sub
 

@@ -21,9 +21,9 @@ Public Class GenerateProject
     Private Shared WithEvents outWinEvents As OutputWindowEvents
     Private Shared action As String
     ''' <summary>
-    ''' Assigned only by the prompt shown when no project file exists. StartAction reads it after
-    ''' GenerateQAProject to decide whether to run the follow-up action. Being shared, it keeps its
-    ''' last answer for later calls.
+    ''' Assigned by the prompt shown when no project file exists, and set back to Yes at each
+    ''' GenerateQAProject. StartAction reads it after GenerateQAProject to decide whether to run the
+    ''' follow-up action.
     ''' </summary>
     Private Shared dlgRes As DialogResult = DialogResult.Yes
 
@@ -50,19 +50,20 @@ Public Class GenerateProject
         Dim saved As Boolean = ActPrj.Saved
 
         action = DoAction
+        dlgRes = DialogResult.Yes
         Try
             If PrlEnv.isProduct(prod) Then
                 WriteLog("Start generate QA project for product: " & prod)
-                If saved Then
+                If Not saved Then
                     Utills.SaveActiveProject(ActPrj)
                     WriteLog("Generate Project: save modified VC project")
                 End If
                 If File.Exists(prjFile) Then
                     WriteLog("File exists: " & prjFile)
                     Dim modified As Boolean = ModifiedQAConfig(prjFile, prod)
-                    ' A True Saved flag counts the same as a newer qanet.cfg here, so either one
-                    ' leads to regeneration.
-                    If modified Or saved Then
+                    ' Unsaved changes in the VC project count the same as a newer qanet.cfg here,
+                    ' so either one leads to regeneration.
+                    If modified Or Not saved Then
                         WriteLog("File exists, new configuration, analysing mode " & prjFile)
                         ' Other actions ask before updating, while an explicit GenerateProject
                         ' regenerates without asking.
@@ -166,8 +167,8 @@ Public Class GenerateProject
     End Function
 
     ''' <summary>
-    ''' Starts the converter without waiting; completion is reported by OnProcessExit. When
-    ''' onlyNETPers is True, NetPers is passed with --file.
+    ''' Runs the converter and waits for it, so the project is there for the action that follows;
+    ''' OnProcessExit also reports its end. When onlyNETPers is True, NetPers is passed with --file.
     ''' </summary>
     Public Shared Sub StartCreateQAProject(Optional ByVal onlyNETPers As Boolean = False, Optional ByVal NetPers As String = Nothing)
         Dim ActSln As Solution = oVB.Solution
@@ -235,7 +236,7 @@ Public Class GenerateProject
             argSng = argSng + " --pcf" & " " & """" & pcfSng & """"
         End If
         argSng = argSng + " --tab " & tabSng & " --id " & tabID & " --cfg " & """" & cfgSng & """"
-        argSng += " --sysinclude " & snginc
+        argSng += " --sysinclude " & """" & snginc & """"
 
         If onlyNETPers Then
             argSng = argSng + " --file " & """" & NetPers & """" & " "
@@ -262,6 +263,8 @@ Public Class GenerateProject
             AddHandler gpProc.Exited, AddressOf OnProcessExit
             WriteLog("Create project: " & gpProc.StartInfo.FileName & " " & gpProc.StartInfo.Arguments)
             gpProc.Start()
+            WriteLog(gpProc.StandardOutput.ReadToEnd())
+            gpProc.WaitForExit()
             WriteLog("Create project OK.")
         End If
 
@@ -449,8 +452,9 @@ Public Class GenerateProject
                 prjCfg = prjCfg & " " & acPrj.ConfigurationManager.ActiveConfiguration.PlatformName & " -----" & vbCrLf
                 WriteToQAPane(SngProd & " Output", prjCfg)
 
-                ' Lock and Unlock receive the same isAnalysing value, which is reset only after
-                ' Unlock.
+                ' Unlock gets the isAnalysing value that Lock got: OnProcessExit may clear the shared
+                ' flag before Unlock.
+                Dim lockedAnalysing As Boolean = isAnalysing
                 If Licence.Lock(SngProd, isAnalysing) Then
                     WriteLog("Licence is locked, start analysing")
                     prodOnExit = SngProd
@@ -462,6 +466,7 @@ Public Class GenerateProject
 
                     Dim prjDspOutput As StreamReader = prjDspProc.StandardOutput
                     Dim prjDspError As StreamReader = prjDspProc.StandardError
+                    Dim errRead As Tasks.Task(Of String) = prjDspError.ReadToEndAsync()
                     Dim tskId As Integer = 0
                     ' tskNo is a shared counter reset for each run; items are flushed only if at
                     ' least one was added.
@@ -484,8 +489,8 @@ Public Class GenerateProject
                         line = prjDspOutput.ReadLine
                     End While
 
-                    ' Standard error is read only after standard output has ended.
-                    Dim stdErr As String = prjDspError.ReadToEnd
+                    ' Standard error is read meanwhile, so that neither pipe fills and stalls qaw.exe.
+                    Dim stdErr As String = errRead.Result
                     If stdErr <> Nothing Then
                         WriteToQAPane(SngProd & " Output", vbCrLf & stdErr)
                     End If
@@ -497,19 +502,21 @@ Public Class GenerateProject
                         FlushTaskListItems()
                     End If
 
-                    Licence.Unlock(SngProd, isAnalysing)
+                    Licence.Unlock(SngProd, lockedAnalysing)
                     WriteLog("Licence unlocked")
                     isAnalysing = False
                     ThreadPool.QueueUserWorkItem(New WaitCallback( _
                        AddressOf Timers.RunTimer), SngProd)
 
                     WriteLog("Restart Timer")
+                    prjDspProc.WaitForExit()
                     WriteLog("Analyse Project exit code: " & CType(prjDspProc.ExitCode, String))
                 Else
                     MessageBox.Show("Unable to obtain the license for: " & SngProd & " " & String.Format("{0:n1}", Licence.verSng) & "!", _
                     "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Connect.mcbAnalyseBuild.Enabled = True
                     DeleteTaskListItems(SngProd)
+                    ThreadPool.QueueUserWorkItem(New WaitCallback(AddressOf Timers.RunTimer), SngProd)
                 End If
             Catch ex As InvalidOperationException
                 WriteLog(ex.ToString)

@@ -113,7 +113,7 @@ Public Class Utills
             ' The masked enum is nonzero only when the ReadOnly bit is set, and the implicit
             ' conversion maps nonzero to True.
             isReadOnly = (attributes And System.IO.FileAttributes.ReadOnly)
-            If prj.Saved And Not isReadOnly Then
+            If Not prj.Saved And Not isReadOnly Then
                 Connect.oVB.ExecuteCommand("File.SaveAll", "")
                 Connect.WriteLog("Saved project.")
             End If
@@ -442,6 +442,7 @@ Public Class Utills
         Dim SelItems As EnvDTE.SelectedItems
         Dim SelItem As EnvDTE.SelectedItem
         SelItems = Connect.oVB.SelectedItems
+        If SelItems.Count = 0 Then Exit Sub
         SelItem = SelItems.Item(1)
         Connect.mcbAnalyseBuild.Enabled = False
         Connect.mcbConfigureQA.Enabled = False
@@ -521,13 +522,13 @@ Public Class Utills
         fName = System.IO.Path.GetTempPath() & "_qanet.temp.p_a"
         FileColl.AddFile(pa, True)
         FileColl.AddFile(fName, True)
+        Dim FileW As System.IO.StreamWriter = Nothing
         Try
             Connect.WriteLog("TempVia: " & product)
             If Not product Is Nothing Then
                 Dim mess, cc_Diag, Optns As String
                 Dim pathOpt As String = ""
                 Dim diag As String = ""
-                Dim FileW As System.IO.StreamWriter
                 Dim addOpt As String
                 set1.DocumentName = PrlEnv.QANetPath & product & "\qanet.cfg"
                 If CBool(set1.MyGet("CBHdrWarning.Checked")) Then pathOpt = " -hdr- " Else pathOpt = " -hdr+ "
@@ -572,6 +573,7 @@ Public Class Utills
             ' failure.
             Return pa
         Catch e As Exception
+            If FileW IsNot Nothing Then FileW.Close()
             Connect.WriteLog(e.ToString())
             MessageBox.Show("Cannot create temporary file", "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return ""
