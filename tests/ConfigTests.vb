@@ -85,14 +85,20 @@ Public Class ConfigTests
         Assert.True(Closed())
     End Sub
 
-    <Fact>
-    Public Sub WithoutAProductTheUsageIsShownAndTheDialogCloses()
-        Dim info As New Diagnostics.ProcessStartInfo(Bin("QANetConfig.exe"))
+    ' Without a product the usage is shown, and without the integration's registry key the error;
+    ' once it is answered, the program ends.
+    <Theory>
+    <InlineData("", False)>
+    <InlineData("QAC", True)>
+    Public Sub WithoutAProductOrTheIntegrationsKeyABoxIsShownAndTheProgramEnds(ByVal arguments As String, ByVal withoutKey As Boolean)
+        Dim info As New Diagnostics.ProcessStartInfo(Bin("QANetConfig.exe"), arguments)
         info.UseShellExecute = False
+        If withoutKey Then info.EnvironmentVariables("MONO_REGISTRY_PATH") = NewFolder()
         Dim before As String() = Windows("QA C/C\+\+ VS \.NET Integration")
         dialog = Diagnostics.Process.Start(info)
         TypeInto(Shown("QA C/C\+\+ VS \.NET Integration", before), "key Return")
         Assert.True(Closed())
+        Assert.Equal(0, dialog.ExitCode)
     End Sub
 
     <Fact>
@@ -171,7 +177,7 @@ Public Class PopulateTests
 
     <Theory>
     <InlineData("QAC", "c:\inc|c:\two", "FOO=1|BAR")>
-    <InlineData("QACPP", "c:\sys", "SD=2| plain| long=3")>
+    <InlineData("QACPP", "c:\sys|c:\long", "SD=2| plain| long=3")>
     Public Sub PopulateReadsTheProductsOwnLines(ByVal product As String, ByVal includes As String, ByVal macros As String)
         Dim file As String = Path.Combine(NewFolder(), "p.p_c")
         IO.File.WriteAllText(file, String.Join(vbLf, {"-i ""C:\Inc""", "-d ""Foo=1""", "", "-D ""bar""", "-i ""c:\two""", _

@@ -177,10 +177,11 @@ Partial Public Class ConfigurationQA
     End Sub
 
     Sub Populate(ByVal fileName As String)
+        Dim sr As StreamReader = Nothing
         Try
             ' The file is opened before the lists are cleared, so an unreadable profile leaves the
             ' previous entries shown.
-            Dim sr As StreamReader = New StreamReader(fileName)
+            sr = New StreamReader(fileName)
             LBMacroDef.Items.Clear()
             LBInclPath.Items.Clear()
             ' Unsorted keeps entries in profile-file order.
@@ -211,9 +212,8 @@ Partial Public Class ConfigurationQA
                             LBMacroDef.Items.Add(subOpts(1).ToUpper())
                         End If
                     Else ' plain QAC++
-                        ' Only the quoted -si form is listed here. Because And binds tighter than
-                        ' Or, the -systeminclude test also needs the line to start with "-si".
-                        If (subOpts(0).Trim() = "-si" Or subOpts(0).Trim() = "-systeminclude" And myString.StartsWith("-si")) Then
+                        ' The quoted -si and -systeminclude forms are listed here.
+                        If (subOpts(0).Trim() = "-si" Or subOpts(0).Trim() = "-systeminclude") Then
                             LBInclPath.Items.Add(subOpts(1))
                         End If
                         If (subOpts(0).Trim() = "-sd" Or subOpts(0).Trim() = "-systemdefine") Then
@@ -238,6 +238,7 @@ Partial Public Class ConfigurationQA
         Catch eFNF As FileNotFoundException
             MessageBox.Show("File Not Found!" + vbNewLine + eFNF.Message, "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch e As Exception
+            If sr IsNot Nothing Then sr.Close()
             MessageBox.Show(e.ToString() + vbNewLine + e.Message, "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 

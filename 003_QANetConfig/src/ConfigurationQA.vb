@@ -112,6 +112,8 @@ Partial Public Class ConfigurationQA
     ''' </summary>
     <STAThread()> _
     Public Shared Sub Main()
-        Application.Run(New ConfigurationQA)
+        ' The constructor closes, and so disposes, the form when the environment cannot be read.
+        Dim dialog As New ConfigurationQA
+        If Not dialog.IsDisposed Then Application.Run(dialog)
     End Sub
 End Class
