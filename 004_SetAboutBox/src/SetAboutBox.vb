@@ -31,9 +31,11 @@ Module SetAboutBox
                 For i = 0 To (datIn.Length - 1)
                     iconData(i) = CByte(datIn.ReadByte())
                 Next i
+                datIn.Close()
                 ' A Byte() is stored as a REG_BINARY value.
                 HKLMKey.SetValue("AboutBoxIcon", iconData)
             End If
+            If HKLMKey IsNot Nothing Then HKLMKey.Close()
         Catch ex As Exception
             Console.WriteLine(ex.ToString())
         End Try
