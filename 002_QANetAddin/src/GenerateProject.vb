@@ -236,7 +236,7 @@ Public Class GenerateProject
             argSng = argSng + " --pcf" & " " & """" & pcfSng & """"
         End If
         argSng = argSng + " --tab " & tabSng & " --id " & tabID & " --cfg " & """" & cfgSng & """"
-        argSng += " --sysinclude " & """" & snginc & """"
+        argSng += " --sysinclude " & """" & snginc.TrimEnd("\"c) & """"
 
         If onlyNETPers Then
             argSng = argSng + " --file " & """" & NetPers & """" & " "
