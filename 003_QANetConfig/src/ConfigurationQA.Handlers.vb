@@ -11,8 +11,6 @@ Imports Microsoft.VisualBasic
 Partial Public Class ConfigurationQA
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
     Private Sub ConfigurationQA_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' These fields are expected to be set before the form is shown. Without them the dialog
         ' closes before reading any settings.
@@ -244,32 +242,30 @@ Partial Public Class ConfigurationQA
 
     End Sub
 
-#End Region
-
     Private Sub BEComp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BEComp.Click
-        Dim helpFileLoc As String = TBCompiler.Text
+        Dim fileLoc As String = TBCompiler.Text
         Try
             ' The text box content is passed as is. An empty box still launches write, with "" as
             ' its argument.
-            System.Diagnostics.Process.Start("write", """" + helpFileLoc + """")
+            System.Diagnostics.Process.Start("write", """" + fileLoc + """")
         Catch eW As Exception
             MessageBox.Show("Wrong Product Path argument!" + vbCrLf + eW.ToString(), "QA C/C++ VS Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub BEMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BEMsg.Click
-        Dim helpFileLoc As String = TBMessage.Text
+        Dim fileLoc As String = TBMessage.Text
         Try
-            System.Diagnostics.Process.Start("write", """" + helpFileLoc + """")
+            System.Diagnostics.Process.Start("write", """" + fileLoc + """")
         Catch eW As Exception
             MessageBox.Show("Wrong Product Path argument!" + vbCrLf + eW.ToString(), "QA C/C++ VS Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub BEAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BEAdd.Click
-        Dim helpFileLoc As String = TBAdditionalVia.Text
+        Dim fileLoc As String = TBAdditionalVia.Text
         Try
-            System.Diagnostics.Process.Start("write", """" + helpFileLoc + """")
+            System.Diagnostics.Process.Start("write", """" + fileLoc + """")
         Catch eW As Exception
             MessageBox.Show("Wrong Product Path argument!" + vbCrLf + eW.ToString(), "QA C/C++ VS Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
