@@ -78,7 +78,7 @@ Public Class Tokenizer
             Select Case sTemp.Chars(i)
 
                 Case cQuotes 'this is a quotes
-                    If i <> 0 AndAlso sTemp.Chars(i - 1) = Chr(&H5C) Then
+                    If i <> 0 AndAlso sTemp.Chars(i - 1) = C_esc Then
                         'the Quotes is located as a escape character quotes "\""
                         'just ignore it
                     ElseIf Not bInQuotes Then
@@ -227,7 +227,7 @@ Public Class Tokenizer
     Public ReadOnly Property HelpRequested() As Boolean
         Get
             ' Prefix matching means "-help" and "/H" also count as a help request.
-            Return CType(IIf(Find("-?") >= 0 OrElse Find("-h") >= 0, 1, 0), Boolean)
+            Return Find("-?") >= 0 OrElse Find("-h") >= 0
         End Get
     End Property
 

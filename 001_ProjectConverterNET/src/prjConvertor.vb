@@ -440,7 +440,7 @@ Private Shared iter As Integer
         perspath = destPath + vcProjName & product & "\" & vcProjName & product & "_personalities" & "\"
         Try
             If Not System.IO.Directory.Exists(perspath) Then
-                Dim dInfo As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(perspath)
+                System.IO.Directory.CreateDirectory(perspath)
             End If
             WriteLog("CreatePersonalityFolder: " & perspath)
         Catch ex As Exception
@@ -671,8 +671,8 @@ Private Shared iter As Integer
                     ' Relative names resolve against the current directory, which getIncludeDir
                     ' and CreatePrj set to the project directory before this runs.
                     fName = System.IO.Path.GetFullPath(fName)
-                    WriteLog(System.IO.Path.GetFullPath(optionsVal(index)))
-                    Dim fReader As New System.IO.StreamReader(System.IO.Path.GetFullPath(optionsVal(index)))
+                    WriteLog(fName)
+                    Dim fReader As New System.IO.StreamReader(fName)
                     Dim arrayOptions As ArrayList
                     Do
                         line = fReader.ReadLine()
@@ -715,9 +715,9 @@ Private Shared iter As Integer
         Dim addInc As String
         Dim addArray As ArrayList
         Dim index As Integer
-        Dim firstStep As String
+        Dim quoteChars As String
         Dim projDir As String
-        Dim qafile As String
+        Dim pchDir As String
         Try
             If compilerTool Is Nothing Then
                 compilerTool = CType(cfg.Tools("VCCLCompilerTool"), VCCLCompilerTool)
@@ -731,7 +731,7 @@ Private Shared iter As Integer
             addArray = extractAdditionalOptions(compilerTool.AdditionalOptions, "-i")
             ' Quote and apostrophe characters are stripped from both ends only, after whitespace
             ' is trimmed.
-            firstStep = """'"
+            quoteChars = """'"
             ' Get includes from CommandTool
             If addInc Is Nothing Then
                 'Go directly to the next part
@@ -743,7 +743,7 @@ Private Shared iter As Integer
                     ' Evaluate expands project macros in the entry; trimming happens before and
                     ' after so that quotes inside the expansion are removed too.
                     dirName(index) = cfg.Evaluate(dirName(index).Trim)
-                    dirName(index) = dirName(index).Trim(firstStep.ToCharArray)
+                    dirName(index) = dirName(index).Trim(quoteChars.ToCharArray)
 
                     If dirName(index) <> Nothing Then
                         ' Paths are made absolute and lowercased, so "-i" entries that differ from
@@ -760,7 +760,7 @@ Private Shared iter As Integer
                     ' Elements are Object, so Trim is late-bound here. That relies on Option
                     ' Strict being off.
                     addArray(index) = cfg.Evaluate(CStr(addArray(index).Trim))
-                    addArray(index) = addArray(index).Trim(firstStep.ToCharArray)
+                    addArray(index) = addArray(index).Trim(quoteChars.ToCharArray)
                     addArray(index) = System.IO.Path.GetFullPath(addArray(index)).ToLower
                     If Not colInclude.Contains(addArray(index)) Then
                         colInclude.Add(addArray(index))
@@ -769,12 +769,12 @@ Private Shared iter As Integer
                 Next
             End If
 
-            qafile = getPrecompiledHeader(compilerTool)
-            If qafile IsNot Nothing Then
-                ' qafile is the precompiled header's directory as returned, not lowercased. Only
+            pchDir = getPrecompiledHeader(compilerTool)
+            If pchDir IsNot Nothing Then
+                ' pchDir is the precompiled header's directory as returned, not lowercased. Only
                 ' an entry with identical case counts as a duplicate.
-                If colInclude.IndexOf(qafile) < 0 Then
-                    colInclude.Add(qafile)
+                If colInclude.IndexOf(pchDir) < 0 Then
+                    colInclude.Add(pchDir)
                 End If
             End If
         Catch ex As Exception
@@ -794,7 +794,7 @@ Private Shared iter As Integer
         Dim dirName As String() = Nothing ' Array of the include directories at every step
         Dim colInclude As New ArrayList ' Use list to avoid duplicates as possible
 
-        Dim firstStep As String
+        Dim quoteChars As String
         Dim projDir As String
         Dim platform As VCPlatform
         Try
@@ -805,7 +805,7 @@ Private Shared iter As Integer
             End If
             projDir = projNET.ProjectDirectory
             System.IO.Directory.SetCurrentDirectory(projDir)
-            firstStep = """'"
+            quoteChars = """'"
             'Initiate the parameters for getting all include dirs
             If addIncludeDir Is Nothing Then
                 'Go directly to the next part
@@ -818,7 +818,7 @@ Private Shared iter As Integer
                     ' Entries naming $(VCInstallDir) are dropped whole rather than evaluated.
                     If dirName(index).IndexOf("$(VCInstallDir)") < 0 Then
                         dirName(index) = cfg.Evaluate(dirName(index).Trim)
-                        dirName(index) = dirName(index).Trim(firstStep.ToCharArray)
+                        dirName(index) = dirName(index).Trim(quoteChars.ToCharArray)
 
                         If dirName(index) <> Nothing Then
                             'Convert relative path to absolute path
@@ -861,8 +861,8 @@ Private Shared iter As Integer
     Private Overloads Shared Function getPrecompiledHeader(ByVal compilerTool As VCCLCompilerTool) As String
         Dim projPrecHeader As String
         Dim projDir As String
-        Dim ruleDir As String
-        Dim firstStep As String
+        Dim headerDir As String
+        Dim quoteChars As String
         If compilerTool Is Nothing Then
             compilerTool = CType(cfg.Tools("VCCLCompilerTool"), VCCLCompilerTool)
         End If
@@ -871,17 +871,17 @@ Private Shared iter As Integer
         ' Try to get the auto pre-compiled header from the compiler tool
         If compilerTool.UsePrecompiledHeader <> pchOption.pchNone Then
             Try
-                firstStep = """'"
+                quoteChars = """'"
                 projPrecHeader = compilerTool.PrecompiledHeaderThrough.Trim()
-                projPrecHeader = projPrecHeader.Trim(firstStep.ToCharArray)
+                projPrecHeader = projPrecHeader.Trim(quoteChars.ToCharArray)
                 projDir = projNET.ProjectDirectory
                 System.IO.Directory.SetCurrentDirectory(projDir)
                 projPrecHeader = cfg.Evaluate(projPrecHeader)
-                ruleDir = IO.Path.GetDirectoryName(projPrecHeader)
+                headerDir = IO.Path.GetDirectoryName(projPrecHeader)
                 ' A bare name such as stdafx.h has no directory part and is placed in the project
                 ' directory, giving for example C:\proj\stdafx.h. The method returns the directory
                 ' (C:\proj), not the header file.
-                If ruleDir.Length = 0 Then
+                If headerDir.Length = 0 Then
                     projPrecHeader = projDir + "\" + projPrecHeader
                 End If
                 projPrecHeader = System.IO.Path.GetFullPath(projPrecHeader)
@@ -949,9 +949,8 @@ Private Shared iter As Integer
         Dim colMarco As New ArrayList
         Dim index As Integer
         Dim defineStr As String()
-        Dim levCompat As Integer
         Dim debugDefined As Boolean
-        Dim defineVals2 As ArrayList
+        Dim addDefines As ArrayList
 
         ' Look for additional defines from the compiler tool
         defineStr = getDefines(compilerTool)
@@ -959,10 +958,9 @@ Private Shared iter As Integer
         ' does not add it a second time when the defines already hold it. A token with surrounding
         ' spaces does not match.
         debugDefined = False
-        defineVals2 = extractAdditionalOptions(compilerTool.AdditionalOptions, "-d")
+        addDefines = extractAdditionalOptions(compilerTool.AdditionalOptions, "-d")
         If defineStr IsNot Nothing Then
-            levCompat = defineStr.Length
-            For index = 0 To levCompat - 1
+            For index = 0 To defineStr.Length - 1
                 If defineStr(index).ToUpper = "_DEBUG" Then
                     debugDefined = True
                     Exit For
@@ -1013,13 +1011,13 @@ Private Shared iter As Integer
         If compilerTool.CompileAsManaged = compileAsManagedOptions.managedAssembly Then
             colMarco.Add("_MANAGED=1")
         End If
-        Dim dlbuffer As Boolean = False
+        Dim stackFrameChecks As Boolean = False
         If InStr(compilerTool.AdditionalOptions, "/GZ") > 0 Then
-            dlbuffer = True
+            stackFrameChecks = True
         End If
 
         If compilerTool.BasicRuntimeChecks <> basicRuntimeCheckOption.runtimeBasicCheckNone Or _
-            compilerTool.SmallerTypeCheck Or dlbuffer Then
+            compilerTool.SmallerTypeCheck Or stackFrameChecks Then
             colMarco.Add("__MSVC_RUNTIME_CHECKS")
         End If
         If compilerTool.TreatWChar_tAsBuiltInType Then
@@ -1061,12 +1059,12 @@ Private Shared iter As Integer
         End If
 
         ' Add other defines
-        If defineVals2 IsNot Nothing Then
-            For index = 0 To defineVals2.Count - 1
+        If addDefines IsNot Nothing Then
+            For index = 0 To addDefines.Count - 1
                 ' The candidate is upper-cased before the lookup, so "-d _mt" is dropped when _MT
                 ' is already implied. A value carrying "=..." is compared whole.
-                If Not colMarco.Contains(defineVals2(index).toUpper) Then
-                    colMarco.Add(defineVals2(index))
+                If Not colMarco.Contains(addDefines(index).toUpper) Then
+                    colMarco.Add(addDefines(index))
                 End If
             Next
 
@@ -1434,7 +1432,6 @@ Private Shared iter As Integer
                         End If
                         listItems(projNET, pchOption.pchUseUsingSpecific)
                         ' ----------------
-                        defAnlPers = CreateNETAnalyserPers(Nothing, pchOption.pchNone)
                         defAnlPers = CreateNETAnalyserPers(Nothing, pchOption.pchNone)
                         If Not usrAnlPers Then
                             AnlPers = defAnlPers
