@@ -50,15 +50,11 @@ Public Class CommandsQA
     ''' holds one entry per product with at least one file, and it is empty if there are none.
     ''' </summary>
     Private Shared Function CreateFileList() As ArrayList
-        Dim dim_op As String
-        Dim dim_op1 As String
-
-        Dim op_list As StreamWriter = Nothing
-        Dim op1_list As StreamWriter = Nothing
+        Dim qacList As StreamWriter = Nothing
+        Dim qacppList As StreamWriter = Nothing
         Dim fileLists As New TempFileCollection
-        Dim qac_var As Hashtable
-        Dim cnt As Integer
-        Dim cnt1 As Integer
+        Dim qacFiles As Integer
+        Dim qacppFiles As Integer
         Dim qac_version As String
         Dim qacpp_version As String
         Dim source_file As String
@@ -68,12 +64,11 @@ Public Class CommandsQA
         Dim product As String
         Dim FileListFile As String
         Dim FileListFilePP As String
-        Dim item As ProjectItem
         Dim selItem As SelectedItem
         Dim selItemsTmp As SelectedItems
 
-        cnt = 0
-        cnt1 = 0
+        qacFiles = 0
+        qacppFiles = 0
         resLists = 0
         proj = getActiveProject()
         qac_version = QACVersion
@@ -91,28 +86,28 @@ Public Class CommandsQA
             If qac_version <> Nothing Then
                 If File.Exists(FileListFile) Then
                     ' Append is False, so the previous run's list is overwritten.
-                    op_list = New StreamWriter(FileListFile, False, System.Text.Encoding.Default)
+                    qacList = New StreamWriter(FileListFile, False, System.Text.Encoding.Default)
                 Else
-                    op_list = File.CreateText(FileListFile)
+                    qacList = File.CreateText(FileListFile)
                 End If
                 WriteLog("Create file list: " & FileListFile)
             End If
         Catch ex As Exception
             WriteLog("Could not create file list: " & FileListFile)
-            cnt = 0
+            qacFiles = 0
         End Try
         Try
             If qacpp_version <> Nothing Then
                 If File.Exists(FileListFilePP) Then
-                    op1_list = New StreamWriter(FileListFilePP, False, System.Text.Encoding.Default)
+                    qacppList = New StreamWriter(FileListFilePP, False, System.Text.Encoding.Default)
                 Else
-                    op1_list = File.CreateText(FileListFilePP)
+                    qacppList = File.CreateText(FileListFilePP)
                 End If
                 WriteLog("Create file list: " & FileListFilePP)
             End If
         Catch ex1 As Exception
             WriteLog("Could not create file list: " & FileListFilePP)
-            cnt1 = 0
+            qacppFiles = 0
         End Try
         selItemsTmp = oVB.SelectedItems
         selItem = selItemsTmp.Item(1)
@@ -123,16 +118,16 @@ Public Class CommandsQA
                 'Check if Selected Item belongs to active project
                 If Not (selItem.ProjectItem.ConfigurationManager Is Nothing) And product <> Nothing And selItem.ProjectItem.ContainingProject.Name = proj.Name Then
                     source_file = selItem.ProjectItem.FileNames(1)
-                    dim_op = CreateOutputDirectory(product, selItem, source_file)
-                    If product = "QAC" And op_list IsNot Nothing Then
-                        op_list.WriteLine("-op " & ChrW(34) & dim_op & ChrW(34))
-                        op_list.WriteLine(ChrW(34) & source_file & ChrW(34))
-                        cnt = cnt + 1
+                    output_dir = CreateOutputDirectory(product, selItem, source_file)
+                    If product = "QAC" And qacList IsNot Nothing Then
+                        qacList.WriteLine("-op " & ChrW(34) & output_dir & ChrW(34))
+                        qacList.WriteLine(ChrW(34) & source_file & ChrW(34))
+                        qacFiles = qacFiles + 1
                     End If
-                    If product = "QACPP" And op1_list IsNot Nothing Then
-                        op1_list.WriteLine("-op " & ChrW(34) & dim_op & ChrW(34))
-                        op1_list.WriteLine(ChrW(34) & source_file & ChrW(34))
-                        cnt1 = cnt1 + 1
+                    If product = "QACPP" And qacppList IsNot Nothing Then
+                        qacppList.WriteLine("-op " & ChrW(34) & output_dir & ChrW(34))
+                        qacppList.WriteLine(ChrW(34) & source_file & ChrW(34))
+                        qacppFiles = qacppFiles + 1
                     End If
                 Else
                     'If active project is null
@@ -141,20 +136,20 @@ Public Class CommandsQA
             End If
         Next
         ' Only the lists opened above are closed.
-        If op_list IsNot Nothing Then
-            op_list.Flush()
-            op_list.Close()
+        If qacList IsNot Nothing Then
+            qacList.Flush()
+            qacList.Close()
         End If
-        If op1_list IsNot Nothing Then
-            op1_list.Flush()
-            op1_list.Close()
+        If qacppList IsNot Nothing Then
+            qacppList.Flush()
+            qacppList.Close()
 
         End If
-        If cnt > 0 Then
+        If qacFiles > 0 Then
             QAFilesList.Add("QAC  " & ChrW(34) & FileListFile & ChrW(34) & ChrW(34))
             WriteLog("Create File list: QAC  " & ChrW(34) & FileListFile & ChrW(34) & ChrW(34))
         End If
-        If cnt1 > 0 Then
+        If qacppFiles > 0 Then
             QAFilesList.Add("QACPP  " & ChrW(34) & FileListFilePP & ChrW(34) & ChrW(34))
             WriteLog("Create File list: QACPP  " & ChrW(34) & FileListFilePP & ChrW(34) & ChrW(34))
 
@@ -177,13 +172,10 @@ Public Class CommandsQA
         Dim FileList As ArrayList
         Dim mode As String = Nothing
         Dim msgStartAnalysis As String = ""
-        Dim fn As String
-        Dim showAll As Boolean
         Dim fileList2 As String
         Dim sbar As EnvDTE.StatusBar
         Dim tmpFileName As String
         Dim runProcess As System.Diagnostics.Process
-        Dim productArgs As String
         Dim productPath As String
         Dim qaw_proj As String
         Dim qavia As String
@@ -193,11 +185,10 @@ Public Class CommandsQA
         Dim output As String
         Dim errored As String
         Dim lcnt As Integer
-        Dim n As String
+        Dim paneHeader As String
         Dim mProject As Project
         Dim qvSln As Solution
         Dim outWindowLis As Events
-        Dim qaOutput As String
         Dim product As String
 
         ' Any other action leaves mode as Nothing and isAnalysing unchanged. The mode strings
@@ -328,10 +319,10 @@ Public Class CommandsQA
                             AddQAPane(product & " Output")
                             qvSln = oVB.Solution
                             mProject = getActiveProject()
-                            n = "----- " & product & " analysis started: Project: "
-                            n = n & mProject.Name & ", Configuration: "
-                            n = n & mProject.ConfigurationManager.ActiveConfiguration.ConfigurationName & " " & mProject.ConfigurationManager.ActiveConfiguration.PlatformName & " -----" & vbCrLf
-                            WriteToQAPane(product & " Output", n)
+                            paneHeader = "----- " & product & " analysis started: Project: "
+                            paneHeader = paneHeader & mProject.Name & ", Configuration: "
+                            paneHeader = paneHeader & mProject.ConfigurationManager.ActiveConfiguration.ConfigurationName & " " & mProject.ConfigurationManager.ActiveConfiguration.PlatformName & " -----" & vbCrLf
+                            WriteToQAPane(product & " Output", paneHeader)
                             runProcess.Start()
 
                             WriteLog("Analyse Process started.")
@@ -628,7 +619,6 @@ Public Class CommandsQA
         Dim filename As String
         Dim txtWin As EnvDTE.TextWindow
         Dim Dw As Window
-        Dim line As Integer
         Dim col As Integer
         Dim txtPan As EnvDTE.TextPane
 
@@ -746,25 +736,24 @@ Public Class CommandsQA
     ''' returns Nothing when the file is not found.
     ''' </summary>
     Private Shared Function FindFileFolders(ByRef projitems As ProjectItems, ByRef pattern As String) As String
-        Dim SearchName As ProjectItem = Nothing
         Dim sfolders As ProjectItems
         Dim foundFile As String = Nothing
         Dim pfile As String
         Dim nillValue As Boolean
-        Dim str As ProjectItem
+        Dim prjItem As ProjectItem
 
-        For Each str In projitems
-            pfile = str.FileNames(0)
+        For Each prjItem In projitems
+            pfile = prjItem.FileNames(0)
             If String.Compare(pattern, pfile, True) = 0 Then
                 foundFile = ""
                 Exit For
             Else
-                sfolders = str.ProjectItems
+                sfolders = prjItem.ProjectItems
                 nillValue = sfolders Is Nothing
                 If nillValue = False Then
                     foundFile = FindFileFolders(sfolders, pattern)
                     If foundFile IsNot Nothing Then
-                        foundFile = str.Name & "\" & foundFile
+                        foundFile = prjItem.Name & "\" & foundFile
                         Exit For
                     End If
                 End If
@@ -785,9 +774,7 @@ Public Class CommandsQA
         Dim qawPro() As System.Diagnostics.Process
         Dim varPro() As System.Diagnostics.Process
         Dim varProPP() As System.Diagnostics.Process
-        Dim cntrl As String
-
-        Dim fileLists As TempFileCollection
+        Dim prod As String
 
         Try
             WriteLog("Trying to stop analysis... ")
@@ -809,14 +796,13 @@ Public Class CommandsQA
             For Each prc In errorProg
                 prc.Kill()
             Next
-            cntrl = Nothing
-            cntrl = getProduct(Nothing, False)
-            AddQAPane(cntrl & " Output", True)
+            prod = getProduct(Nothing, False)
+            AddQAPane(prod & " Output", True)
             ' Any product other than "QAC" gets the C++ message.
-            If cntrl = "QAC" Then
-                WriteToQAPane(cntrl & " Output", vbCrLf & "QA C Analysis was stopped!!" & vbCrLf)
+            If prod = "QAC" Then
+                WriteToQAPane(prod & " Output", vbCrLf & "QA C Analysis was stopped!!" & vbCrLf)
             Else
-                WriteToQAPane(cntrl & " Output", vbCrLf & "QA C++ Analysis was stopped!!" & vbCrLf)
+                WriteToQAPane(prod & " Output", vbCrLf & "QA C++ Analysis was stopped!!" & vbCrLf)
             End If
             WriteLog("Analysis stopped.")
             Dim tmpFiles As New TempFileCollection

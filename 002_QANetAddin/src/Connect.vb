@@ -471,11 +471,10 @@ Public Class Connect
         ' Starting from Nothing means a failed Add returns Nothing to the caller.
         Dim objTBar As Microsoft.Office.Core.CommandBar = Nothing
         Try
-            If Floating Then typ = 4 Else typ = 1
-            ' Add takes name, position, menu bar and temporary. Position 4 is msoBarFloating
-            ' and 1 is msoBarTop. Temporary is True, so the host does not keep the bar between
-            ' sessions; that is why InitToolbarPosition and SaveToolbarPosition store the
-            ' placement in their own XML file.
+            If Floating Then typ = Microsoft.Office.Core.MsoBarPosition.msoBarFloating Else typ = Microsoft.Office.Core.MsoBarPosition.msoBarTop
+            ' Add takes name, position, menu bar and temporary. Temporary is True, so the host
+            ' does not keep the bar between sessions; that is why InitToolbarPosition and
+            ' SaveToolbarPosition store the placement in their own XML file.
             objTBar = CType(oVB.CommandBars, Microsoft.Office.Core.CommandBars).Add(Caption, typ, , True)
             objTBar.Visible = True
             ' The saved placement is applied before the bar is returned.
@@ -701,7 +700,6 @@ Public Class Connect
             Dim res As String = Nothing
             Try
                 myTSettings.DocumentName = fileToolPos
-                Dim accTop As Integer = CType(TBar.Position, Integer)
                 ' res keeps only the result of the latest Save_Config_Parameter call, which is
                 ' the one logged below.
                 res = myTSettings.Save_Config_Parameter("tRowIndex", TBar.RowIndex, fileToolPos)

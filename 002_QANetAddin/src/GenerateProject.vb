@@ -153,7 +153,7 @@ Public Class GenerateProject
             Dim qaPrjDate As DateTime = FileSystem.FileDateTime(prjFile)
 
             Dim timeSpan As TimeSpan = qanetCfgDate.Subtract(qaPrjDate)
-            WriteLog("Project Time Span: " & CType(timeSpan.TotalSeconds, String))
+            WriteLog("Project Time Span: " & timeSpan.TotalSeconds)
             If timeSpan.TotalSeconds > 0 Then
                 Return True
             Else
@@ -212,8 +212,8 @@ Public Class GenerateProject
                 pcfSng = qaSettings.MyGet("TBAdditionalVia.Text")
             End If
             ' Include directories come only from the Win32 platform.
-            Dim wf32 As VCPlatform = vcActPrj.Platforms("Win32")
-            snginc = wf32.IncludeDirectories
+            Dim win32Platform As VCPlatform = vcActPrj.Platforms("Win32")
+            snginc = win32Platform.IncludeDirectories
         Catch ex As Exception
             WriteLog(ex.ToString)
             MessageBox.Show(ex.ToString, "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -308,18 +308,18 @@ Public Class GenerateProject
     ''' </summary>
     Private Shared Function getQAPrjOutPath(ByVal product As String) As String
         Dim vcAP As VCProject = Utills.getActiveVCProject
-        Dim tmp As String = vcAP.Name & product
+        Dim prjName As String = vcAP.Name & product
         Dim sngPath As String
-        sngPath = PrlEnv.getOutPath(product) & tmp & "\" & tmp & "_output\"
+        sngPath = PrlEnv.getOutPath(product) & prjName & "\" & prjName & "_output\"
         WriteLog("getQAPrjOutPath(): " & sngPath)
         Return sngPath
     End Function
 
     Public Shared Function getQAPrjName(ByVal product As String) As String
         Dim vcAP As VCProject = Utills.getActiveVCProject
-        Dim tmp As String = vcAP.Name & product
+        Dim prjName As String = vcAP.Name & product
         Dim sngPath As String
-        sngPath = PrlEnv.getOutPath(product) & tmp & "\" & tmp & ".prj"
+        sngPath = PrlEnv.getOutPath(product) & prjName & "\" & prjName & ".prj"
         WriteLog("getQAPrjName: " & sngPath)
         Return sngPath
     End Function
@@ -510,7 +510,7 @@ Public Class GenerateProject
 
                     WriteLog("Restart Timer")
                     prjDspProc.WaitForExit()
-                    WriteLog("Analyse Project exit code: " & CType(prjDspProc.ExitCode, String))
+                    WriteLog("Analyse Project exit code: " & prjDspProc.ExitCode)
                 Else
                     MessageBox.Show("Unable to obtain the license for: " & SngProd & " " & String.Format("{0:n1}", Licence.verSng) & "!", _
                     "QA C/C++ VS .NET Integration", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -514,35 +514,34 @@ Public Class Utills
     ''' </summary>
     Public Shared Function TempVia(ByVal product As String, Optional ByVal prjOptions As Boolean = False) As String
         Dim fName As String = ""
-        Dim pa As String = ""
+        Dim viaFile As String = ""
         Dim FileColl As New System.CodeDom.Compiler.TempFileCollection
         Dim set1 As MySettings
         set1 = New MySettings
-        pa = System.IO.Path.GetTempPath() & "_QAConfigNET.temp.via"
+        viaFile = System.IO.Path.GetTempPath() & "_QAConfigNET.temp.via"
         fName = System.IO.Path.GetTempPath() & "_qanet.temp.p_a"
-        FileColl.AddFile(pa, True)
+        FileColl.AddFile(viaFile, True)
         FileColl.AddFile(fName, True)
         Dim FileW As System.IO.StreamWriter = Nothing
         Try
             Connect.WriteLog("TempVia: " & product)
             If Not product Is Nothing Then
-                Dim mess, cc_Diag, Optns As String
-                Dim pathOpt As String = ""
+                Dim mess, compilerPers As String
+                Dim hdrOpt As String = ""
                 Dim diag As String = ""
                 Dim addOpt As String
                 set1.DocumentName = PrlEnv.QANetPath & product & "\qanet.cfg"
-                If CBool(set1.MyGet("CBHdrWarning.Checked")) Then pathOpt = " -hdr- " Else pathOpt = " -hdr+ "
+                If CBool(set1.MyGet("CBHdrWarning.Checked")) Then hdrOpt = " -hdr- " Else hdrOpt = " -hdr+ "
                 If CBool(set1.MyGet("CBDiagMode.Checked")) Then diag = "-su 0-7"
                 If prjOptions Then
-                    Optns = pathOpt & diag & getInclHstOption(product)
-                    Return Optns
+                    Return hdrOpt & diag & getInclHstOption(product)
                 Else
-                    If Not System.IO.File.Exists(pa) Then
-                        System.IO.File.Delete(pa)
+                    If Not System.IO.File.Exists(viaFile) Then
+                        System.IO.File.Delete(viaFile)
                     End If
                     ' Overwrites any previous content and uses the system ANSI code page, not
                     ' UTF-8.
-                    FileW = New System.IO.StreamWriter(pa, False, System.Text.Encoding.Default)
+                    FileW = New System.IO.StreamWriter(viaFile, False, System.Text.Encoding.Default)
                     ' The via file lists, one per line, the generated project file, the message
                     ' and compiler via files, the header switch, the diagnostic switch, -hmw+ for
                     ' QACPP, the include switch and additionalOptions.via last. Empty switches
@@ -555,23 +554,23 @@ Public Class Utills
                     If Not mess.Equals("") Then
                         FileW.WriteLine("-via " & Chr(34) & mess & Chr(34))
                     End If
-                    cc_Diag = set1.MyGet("TBCompiler.Text")
-                    If Not cc_Diag.Equals("") Then
-                        FileW.WriteLine("-via " & Chr(34) & cc_Diag & Chr(34))
+                    compilerPers = set1.MyGet("TBCompiler.Text")
+                    If Not compilerPers.Equals("") Then
+                        FileW.WriteLine("-via " & Chr(34) & compilerPers & Chr(34))
                     End If
-                    FileW.WriteLine(pathOpt.Trim())
+                    FileW.WriteLine(hdrOpt.Trim())
                     FileW.WriteLine(diag.Trim())
                     If isHMWarnings(product) Then FileW.WriteLine("-hmw+")
                     FileW.WriteLine(getInclHstOption(product).TrimStart)
                     addOpt = PrlEnv.QANetPath & product & "\additionalOptions.via"
                     FileW.WriteLine("-via " & Chr(34) & addOpt & Chr(34))
                     FileW.Close()
-                    Connect.WriteLog("Created via file: " & pa)
+                    Connect.WriteLog("Created via file: " & viaFile)
                 End If
             End If
-            ' pa is returned even when product is Nothing and nothing was written. "" signals
-            ' failure.
-            Return pa
+            ' viaFile is returned even when product is Nothing and nothing was written. ""
+            ' signals failure.
+            Return viaFile
         Catch e As Exception
             If FileW IsNot Nothing Then FileW.Close()
             Connect.WriteLog(e.ToString())
@@ -722,7 +721,7 @@ Public Class Utills
             Dim path As String = PrlEnv.QANetPath()
             set1 = New MySettings
             set1.DocumentName = path & "bin\QANetConfig.exe.config"
-            Dim s As String = set1.Save_Config_Parameter("ProductForHeaders.Text", product, set1.DocumentName)
+            set1.Save_Config_Parameter("ProductForHeaders.Text", product, set1.DocumentName)
         Catch e As Exception
             Connect.WriteLog("Cannot Save Product for Headers: " & vbCrLf & e.ToString())
             Exit Sub

@@ -15,6 +15,7 @@ Namespace Microsoft.Office.Core
 
     Public Enum MsoBarPosition
         msoBarTop = 1
+        msoBarFloating = 4
     End Enum
 
     Public Class CommandBars
