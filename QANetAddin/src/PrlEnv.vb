@@ -15,7 +15,9 @@ Public Class PrlEnv
     ''' </summary>
     Public Shared ReadOnly Property QANetPath() As String
         Get
-            Return CStr(Registry.LocalMachine.OpenSubKey(IntegrationKey).GetValue("QANetPath"))
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(IntegrationKey)
+                Return CStr(key.GetValue("QANetPath"))
+            End Using
         End Get
     End Property
 
@@ -54,7 +56,9 @@ Public Class PrlEnv
     End Function
 
     Public Shared Function isProduct(ByVal product As String) As Boolean
-        Return ProductKey(product) IsNot Nothing
+        Using key As RegistryKey = ProductKey(product)
+            Return key IsNot Nothing
+        End Using
     End Function
 
     ''' <summary>
@@ -123,11 +127,12 @@ Public Class PrlEnv
     ''' Gives the process the product's environment; False when the product is not installed.
     ''' </summary>
     Public Shared Function setPrlEnv(ByVal process As Process, ByVal product As String) As Boolean
-        Dim key As RegistryKey = ProductKey(product)
-        If key Is Nothing Then Return False
-        For Each name As String In key.GetValueNames()
-            process.StartInfo.EnvironmentVariables(name) = CStr(key.GetValue(name))
-        Next
+        Using key As RegistryKey = ProductKey(product)
+            If key Is Nothing Then Return False
+            For Each name As String In key.GetValueNames()
+                process.StartInfo.EnvironmentVariables(name) = CStr(key.GetValue(name))
+            Next
+        End Using
         Return True
     End Function
 
@@ -137,8 +142,9 @@ Public Class PrlEnv
     End Function
 
     Private Shared Function ProductVar(ByVal product As String, ByVal name As String) As String
-        Dim key As RegistryKey = ProductKey(product)
-        If key Is Nothing Then Return Nothing
-        Return CStr(key.GetValue(name))
+        Using key As RegistryKey = ProductKey(product)
+            If key Is Nothing Then Return Nothing
+            Return CStr(key.GetValue(name))
+        End Using
     End Function
 End Class
